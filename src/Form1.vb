@@ -82,6 +82,14 @@ Public Class Form1
 
     End Sub
 
+    ''' <summary>
+    ''' The folder path of a node. FullPath joins the node texts with "\", so below the root "/" of
+    ''' Mono it reads "/\tmp", which is taken for a network path: the "\" after that root is dropped.
+    ''' </summary>
+    Private Function FolderPath(ByVal node As TreeNode) As String
+        Return node.FullPath.Replace("/\", "/")
+    End Function
+
     Private Sub trvDirectories_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles trvDirectories.AfterSelect
         'Refresh files
 
@@ -105,7 +113,7 @@ Public Class Form1
 
         ' FullPath joins the node texts with the tree's separator, with a drive name as the top
         ' node. The resulting path is checked with Exists before any listing.
-        dir = New System.IO.DirectoryInfo(e.Node.FullPath)
+        dir = New System.IO.DirectoryInfo(FolderPath(e.Node))
         If dir.Exists = True Then
 
             subdirs = dir.GetDirectories
@@ -185,27 +193,27 @@ Public Class Form1
         Dim strPath As String
 
         If lstvFiles.SelectedItems.Count > 0 Then 'If there is an item selected
-            ' A drive root's FullPath already ends with "\", for example "C:\", so the separator
+            ' A drive root already ends with the separator, for example "C:\" or "/", so the separator
             ' is added only for deeper folders.
-            If trvDirectories.SelectedNode.FullPath.EndsWith("\") Then 'Depending of the directory that we choose some path writing varies
+            If FolderPath(trvDirectories.SelectedNode).EndsWith(System.IO.Path.DirectorySeparatorChar) Then 'Depending of the directory that we choose some path writing varies
                 If Stage = 1 Then
-                    ImagePath = trvDirectories.SelectedNode.FullPath & lstvFiles.SelectedItems(0).Text
+                    ImagePath = FolderPath(trvDirectories.SelectedNode) & lstvFiles.SelectedItems(0).Text
                 ElseIf Stage = 2 Then
-                    InputPath = trvDirectories.SelectedNode.FullPath & lstvFiles.SelectedItems(0).Text
+                    InputPath = FolderPath(trvDirectories.SelectedNode) & lstvFiles.SelectedItems(0).Text
                 ElseIf Stage = 3 Then
-                    OutputPath = trvDirectories.SelectedNode.FullPath & lstvFiles.SelectedItems(0).Text
+                    OutputPath = FolderPath(trvDirectories.SelectedNode) & lstvFiles.SelectedItems(0).Text
                     ' strPath is the path of the name typed in txtCreate. It is used only to
                     ' recognise a file that was just created.
-                    strPath = trvDirectories.SelectedNode.FullPath & txtCreate.Text
+                    strPath = FolderPath(trvDirectories.SelectedNode) & txtCreate.Text
                 End If
             Else
                 If Stage = 1 Then
-                    ImagePath = trvDirectories.SelectedNode.FullPath & "\" & lstvFiles.SelectedItems(0).Text
+                    ImagePath = FolderPath(trvDirectories.SelectedNode) & "\" & lstvFiles.SelectedItems(0).Text
                 ElseIf Stage = 2 Then
-                    InputPath = trvDirectories.SelectedNode.FullPath & "\" & lstvFiles.SelectedItems(0).Text
+                    InputPath = FolderPath(trvDirectories.SelectedNode) & "\" & lstvFiles.SelectedItems(0).Text
                 ElseIf Stage = 3 Then
-                    OutputPath = trvDirectories.SelectedNode.FullPath & "\" & lstvFiles.SelectedItems(0).Text
-                    strPath = trvDirectories.SelectedNode.FullPath & "\" & txtCreate.Text
+                    OutputPath = FolderPath(trvDirectories.SelectedNode) & "\" & lstvFiles.SelectedItems(0).Text
+                    strPath = FolderPath(trvDirectories.SelectedNode) & "\" & txtCreate.Text
                 End If
             End If
         Else
@@ -268,7 +276,7 @@ Public Class Form1
             ' matched.
             If Not ImagePath.EndsWith(".tif") And Not ImagePath.EndsWith(".tiff") And Not ImagePath.EndsWith(".TIF") And Not ImagePath.EndsWith(".TIFF") Then
 
-                Dim objImage As Bitmap = CType(Bitmap.FromFile(ImagePath, True), Bitmap)
+                Dim objImage As Bitmap = CType(Bitmap.FromFile(ImagePath.Replace("\", System.IO.Path.DirectorySeparatorChar), True), Bitmap)
                 Dim objGraphics As Graphics
                 Dim sngScaleX As Double
                 Dim sngScaleY As Double
@@ -379,22 +387,22 @@ Public Class Form1
 
                         ' The preview is disabled while the output file is chosen.
                         rtbDeformation.Enabled = False
+
+                        Me.ttpTips.SetToolTip(Me.trvDirectories, "Choose the directory in which the output file is stored.")
+                        Me.ttpTips.SetToolTip(Me.lstvFiles, "Choose the output file to store the results.")
+
+                        Me.ttpTips.SetToolTip(Me.btnPrevious, "Go back to choose another deformations file.")
+                        Me.ttpTips.SetToolTip(Me.btnNext, "Continue to choose the substrate parameters.")
+
+                        lblStage.Text = "Step 3: Select the Output file."
+                        message = "Search the folder where the output file is going to be stored." & ControlChars.CrLf _
+                                   & "Then choose or create the output file." & ControlChars.CrLf _
+                                   & "Finally click the ""Next"" button."
+                        lblInfo.Text = message
                     Else
                         MsgBox("The chosen input file doesn't have the correct number of columns.", MsgBoxStyle.Information, "Information")
                     End If
                     rtbDeformation.Text = Nothing
-
-                    Me.ttpTips.SetToolTip(Me.trvDirectories, "Choose the directory in which the output file is stored.")
-                    Me.ttpTips.SetToolTip(Me.lstvFiles, "Choose the output file to store the results.")
-
-                    Me.ttpTips.SetToolTip(Me.btnPrevious, "Go back to choose another deformations file.")
-                    Me.ttpTips.SetToolTip(Me.btnNext, "Continue to choose the substrate parameters.")
-
-                    lblStage.Text = "Step 3: Select the Output file."
-                    message = "Search the folder where the output file is going to be stored." & ControlChars.CrLf _
-                               & "Then choose or create the output file." & ControlChars.CrLf _
-                               & "Finally click the ""Next"" button."
-                    lblInfo.Text = message
                 End If
 
             Case 3
@@ -709,10 +717,10 @@ Public Class Form1
                 txtCreate.Text = txtCreate.Text & ".txt"
             End If
 
-            If trvDirectories.SelectedNode.FullPath.EndsWith("\") Then
-                OutputPath = trvDirectories.SelectedNode.FullPath & txtCreate.Text
+            If FolderPath(trvDirectories.SelectedNode).EndsWith(System.IO.Path.DirectorySeparatorChar) Then
+                OutputPath = FolderPath(trvDirectories.SelectedNode) & txtCreate.Text
             Else
-                OutputPath = trvDirectories.SelectedNode.FullPath & "\" & txtCreate.Text
+                OutputPath = FolderPath(trvDirectories.SelectedNode) & "\" & txtCreate.Text
             End If
 
             If OutputPath = InputPath Then

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Opens Form1 the way the program does, through My.MyApplication, and answers the message boxes
 ''' that it shows.
@@ -20,6 +18,13 @@ Public Module Wizard
         form.Show()
         Return form
     End Function
+
+    ''' <summary>
+    ''' Types one character into a control, as a key press.
+    ''' </summary>
+    Sub Press(control As Control, key As Char)
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {New KeyPressEventArgs(key)})
+    End Sub
 
     ''' <summary>
     ''' Runs action, closes each message box it shows with answer, and returns their texts.
