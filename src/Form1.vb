@@ -582,7 +582,7 @@ Public Class Form1
                                     ' Wait is True, so this call blocks the UI thread until
                                     ' Calc.exe exits. The controls disabled above stay disabled
                                     ' for that whole time and are re-enabled only afterwards.
-                                    Shell("rsc\Calc.exe", AppWinStyle.MinimizedFocus, True)
+                                    Shell("rsc/Calc.exe", AppWinStyle.MinimizedFocus, True)
 
                                     Me.btnCancel.Enabled = True
                                     Me.btnPrevious.Enabled = True

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Drives Form1 through its steps as a user does, on files made in a temporary folder: an image,
-''' a deformation file of 4 columns and one of 3.
+''' a deformation file of 4 columns and one of 3. The folder's rsc/ serves Calculate as working folder.
 ''' </summary>
 Public Class WizardTests
     Implements IDisposable
@@ -10,6 +10,7 @@ Public Class WizardTests
 
     Sub New()
         Directory.CreateDirectory(Path.Combine(folder, "sub"))
+        Directory.CreateDirectory(Path.Combine(folder, "rsc"))
         Using image As New Bitmap(40, 20)
             Using g = Graphics.FromImage(image)
                 g.Clear(Color.Red)
@@ -61,12 +62,12 @@ Public Class WizardTests
     <Fact>
     Sub BrowseListsSubfoldersOnceAndOnlyTheStepsFiles()
         Dim node = form.trvDirectories.SelectedNode
-        Assert.Equal({"sub"}, node.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+        Assert.Equal({"rsc", "sub"}, node.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).OrderBy(Function(t) t))
         Assert.Equal({"cell.png"}, Listed())
         form.trvDirectories.SelectedNode = node.Nodes(0)
         form.trvDirectories.SelectedNode = node
         Assert.False(node.IsExpanded)
-        Assert.Equal(1, node.Nodes.Count)
+        Assert.Equal(2, node.Nodes.Count)
     End Sub
 
     <Fact>
@@ -153,5 +154,65 @@ Public Class WizardTests
     Sub CancelAsksAndNoKeepsTheWindow()
         Assert.Equal({"Are you sure you want to close?"}, Messages(AddressOf form.btnCancel.PerformClick, DialogResult.No))
         Assert.True(form.Visible)
+    End Sub
+    <Fact>
+    Sub CalculateWritesTheParametersAndRunsTheSolver()
+        Dim working = Environment.CurrentDirectory
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Calc.exe"), Path.Combine(folder, "rsc", "Calc.exe"))
+        Environment.CurrentDirectory = folder
+        Try
+            Reach(4)
+            form.txtE.Text = "1000"
+            form.txtSigma.Text = "0.3"
+            form.txtH.Text = "100"
+            form.txtDeltaH.Text = "5"
+            form.txtFcal.Text = "2*3/4"
+            form.btnNext.PerformClick()
+        Finally
+            Environment.CurrentDirectory = working
+        End Try
+        Assert.Equal({folder & "/cell.png", "1000", "100", "95", "0.3", folder & "/shape.txt", folder & "/out.txt", "1.5"},
+                     File.ReadAllLines(Path.Combine(folder, "rsc", "param.dat")).Select(Function(l) l.Replace("\", "/")))
+        Dim shear = 1000 / (2 * 1.3) * 1.5 / 95
+        Dim expected = {New Double() {15, 30, shear * 0.5, shear * -0.25}, New Double() {45, 60, shear * 1, shear * 2}}
+        Dim rows = File.ReadAllLines(Path.Combine(folder, "out.txt"))
+        Assert.Equal(2, rows.Length)
+        For r = 0 To 1
+            Dim values = rows(r).Split(" "c).Select(Function(x) Double.Parse(x, Globalization.CultureInfo.InvariantCulture)).ToArray()
+            For c = 0 To 3
+                Assert.Equal(expected(r)(c), values(c), 9)
+            Next
+        Next
+        Assert.True(form.btnNext.Enabled AndAlso form.txtE.Enabled)
+    End Sub
+
+    <Fact>
+    Sub CalculateAsksForEachEmptyFieldAndWritesNothing()
+        Reach(4)
+        Dim working = Environment.CurrentDirectory
+        Environment.CurrentDirectory = folder
+        Try
+            Dim calculate As Action = AddressOf form.btnNext.PerformClick
+            Assert.Equal({"You have to specify a value of the Young's modulus."}, Messages(calculate))
+            form.txtE.Text = "1000"
+            Assert.Equal({"You have to specify a value of the Poison's ratio."}, Messages(calculate))
+            form.txtSigma.Text = "0.3"
+            Assert.Equal({"You have to specify the thikness of the substrate."}, Messages(calculate))
+            form.txtH.Text = "100"
+            Assert.Equal({"You have to specify the distance between the surface of the gel and the measurement plane."}, Messages(calculate))
+            form.txtDeltaH.Text = "5"
+            Assert.Equal({"You have to specify the calibration factor."}, Messages(calculate))
+        Finally
+            Environment.CurrentDirectory = working
+        End Try
+        Assert.False(File.Exists(Path.Combine(folder, "rsc", "param.dat")))
+    End Sub
+
+    <Fact>
+    Sub AboutOpensForm2()
+        form.AboutToolStripMenuItem.PerformClick()
+        Dim about = Application.OpenForms.OfType(Of Global.DynaCyte.Form2)().Single()
+        Assert.True(about.Visible)
+        about.Dispose()
     End Sub
 End Class
