@@ -16,7 +16,7 @@ Module Calc
 
         Using output As New StreamWriter(param(6))
             For Each row In File.ReadAllLines(param(5))
-                Dim v() As Double = Array.ConvertAll(row.Split({" "c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries),
+                Dim v() As Double = Array.ConvertAll(row.Split({" "c}, StringSplitOptions.RemoveEmptyEntries),
                                                     Function(s) Double.Parse(s, CultureInfo.InvariantCulture))
                 If v.Length = 4 Then
                     output.WriteLine(String.Join(" ", Array.ConvertAll({v(0) * fcal, v(1) * fcal,
