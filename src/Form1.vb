@@ -116,14 +116,21 @@ Public Class Form1
         dir = New System.IO.DirectoryInfo(FolderPath(e.Node))
         If dir.Exists = True Then
 
-            subdirs = dir.GetDirectories
+            ' A folder that may not be listed is reported and leaves the file list empty.
+            Try
+                subdirs = dir.GetDirectories
+            Catch ex As UnauthorizedAccessException
+                MsgBox("You don't have permission to open this folder.", MsgBoxStyle.Information, "Information")
+                lstvFiles.Items.Clear()
+                Exit Sub
+            End Try
 
             ' Children are loaded only the first time a node is selected. Folders created later do
             ' not appear under a node that is already filled.
             If e.Node.Nodes.Count = 0 Then
                 For Each subdir In subdirs
                     subnode = New TreeNode(subdir.Name, 1, 2)
-                    e.Node.Nodes.Add(subnode.Text)
+                    e.Node.Nodes.Add(subnode)
                 Next
                 e.Node.Expand()
             End If
@@ -357,6 +364,7 @@ Public Class Form1
                     ' The line's String is converted to a Char array so that each position can be
                     ' compared with its neighbour.
                     charArray = reader.ReadLine
+                    reader.Close()
 
                     While EOF = False
                         If l = charArray.Length Then
@@ -399,10 +407,10 @@ Public Class Form1
                                    & "Then choose or create the output file." & ControlChars.CrLf _
                                    & "Finally click the ""Next"" button."
                         lblInfo.Text = message
+                        rtbDeformation.Text = Nothing
                     Else
                         MsgBox("The chosen input file doesn't have the correct number of columns.", MsgBoxStyle.Information, "Information")
                     End If
-                    rtbDeformation.Text = Nothing
                 End If
 
             Case 3
@@ -474,7 +482,7 @@ Public Class Form1
                                     Dim m As Integer = -2
                                     Dim s As String = txtFcal.Text
 
-                                    If s.First = "/" Or s.First = "*" Or s.Last = "/" Or s.Last = "*" Then
+                                    If s.First = "/" Or s.First = "*" Or s.Last = "/" Or s.Last = "*" Or s.Split("*"c, "/"c).Any(Function(t) Not IsNumeric(t)) Then
                                         MsgBox("Check the specified calibration factor.", MsgBoxStyle.Information, "Calibration factor")
                                         Exit Sub
                                     Else
@@ -867,7 +875,7 @@ Public Class Form1
             Dim m As Integer = -2
             Dim s As String = txtFcal.Text
 
-            If s.First = "/" Or s.First = "*" Or s.Last = "/" Or s.Last = "*" Then
+            If s.First = "/" Or s.First = "*" Or s.Last = "/" Or s.Last = "*" Or s.Split("*"c, "/"c).Any(Function(t) Not IsNumeric(t)) Then
                 MsgBox("Check the specified calibration factor.", MsgBoxStyle.Information, "Calibration factor")
             Else
 

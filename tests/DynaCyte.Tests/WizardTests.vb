@@ -90,6 +90,7 @@ Public Class WizardTests
         Pick("three.txt")
         Assert.Equal({"The chosen input file doesn't have the correct number of columns."}, Messages(AddressOf form.btnNext.PerformClick))
         Assert.Equal("Step 2: Select the Deformations file.", form.lblStage.Text)
+        Assert.Contains("1 2 3", form.rtbDeformation.Text)
         Pick("shape.txt")
         Assert.Contains(" 30  40 1 2", form.rtbDeformation.Text)
         form.btnNext.PerformClick()
@@ -124,6 +125,8 @@ Public Class WizardTests
         Assert.Equal("", form.txtSigma.Text)
         Wizard.Press(form.txtE, Chr(13))
         Assert.True(form.txtSigma.Focused)
+        form.txtFcal.Text = "2**3"
+        Assert.Equal({"Check the specified calibration factor."}, Messages(Sub() Wizard.Press(form.txtFcal, Chr(13))))
         form.txtFcal.Text = "2*3/4"
         Wizard.Press(form.txtFcal, Chr(13))
         Assert.Equal("1.5", form.txtFcal.Text)
@@ -202,6 +205,8 @@ Public Class WizardTests
             Assert.Equal({"You have to specify the distance between the surface of the gel and the measurement plane."}, Messages(calculate))
             form.txtDeltaH.Text = "5"
             Assert.Equal({"You have to specify the calibration factor."}, Messages(calculate))
+            form.txtFcal.Text = "2a3"
+            Assert.Equal({"Check the specified calibration factor."}, Messages(calculate))
         Finally
             Environment.CurrentDirectory = working
         End Try
