@@ -29,7 +29,7 @@ Public Module Wizard
     ''' <summary>
     ''' Runs action, closes each message box it shows with answer, and returns their texts.
     ''' </summary>
-    Function Answering(answer As DialogResult, action As Action) As List(Of String)
+    Function Messages(action As Action, Optional answer As DialogResult = DialogResult.OK) As String()
         Dim texts As New List(Of String)
         Dim timer As New Timer With {.Interval = 20}
         AddHandler timer.Tick,
@@ -49,6 +49,6 @@ Public Module Wizard
         Finally
             timer.Dispose()
         End Try
-        Return texts
+        Return texts.ToArray()
     End Function
 End Module

@@ -48,10 +48,6 @@ Public Class WizardTests
         Return form.lstvFiles.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t).ToArray()
     End Function
 
-    Private Function Messages(action As Action, Optional answer As DialogResult = DialogResult.OK) As String()
-        Return Wizard.Answering(answer, action).ToArray()
-    End Function
-
     Private Sub Reach(stage As Integer)
         Pick("cell.png")
         form.btnNext.PerformClick()
@@ -158,6 +154,7 @@ Public Class WizardTests
         Assert.Equal({"Are you sure you want to close?"}, Messages(AddressOf form.btnCancel.PerformClick, DialogResult.No))
         Assert.True(form.Visible)
     End Sub
+
     <Fact>
     Sub CalculateWritesTheParametersAndRunsTheSolver()
         Dim working = Environment.CurrentDirectory
