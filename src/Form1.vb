@@ -864,9 +864,9 @@ Public Class Form1
     End Sub
 
     Private Sub txtFcal_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFcal.KeyPress
-        ' Chr(13) is Enter. It evaluates the expression and shows the result, using the same
-        ' method as the Calculate step.
-        If e.KeyChar = Chr(13) AndAlso txtFcal.Text <> Nothing Then
+        ' Enter evaluates the expression and shows the result, using the same method as the
+        ' Calculate step.
+        If e.KeyChar = ControlChars.Cr AndAlso txtFcal.Text <> Nothing Then
             Dim Fcal As Double
             Dim Fchar() As Char = "a"
             Dim EOF As Boolean = False
@@ -922,27 +922,26 @@ Public Class Form1
     End Sub
 
     Private Sub txtE_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtE.KeyPress
-        ' Enter (13) or Tab (9) moves the focus through the fields in the order E, Sigma, H,
-        ' DeltaH, Fcal.
-        If e.KeyChar = Chr(13) Or e.KeyChar = Chr(9) Then
+        ' Enter or Tab moves the focus through the fields in the order E, Sigma, H, DeltaH, Fcal.
+        If e.KeyChar = ControlChars.Cr Or e.KeyChar = ControlChars.Tab Then
             txtSigma.Focus()
         End If
     End Sub
 
     Private Sub txtSigma_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSigma.KeyPress
-        If e.KeyChar = Chr(13) Or e.KeyChar = Chr(9) Then
+        If e.KeyChar = ControlChars.Cr Or e.KeyChar = ControlChars.Tab Then
             txtH.Focus()
         End If
     End Sub
 
     Private Sub txtH_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtH.KeyPress
-        If e.KeyChar = Chr(13) Or e.KeyChar = Chr(9) Then
+        If e.KeyChar = ControlChars.Cr Or e.KeyChar = ControlChars.Tab Then
             txtDeltaH.Focus()
         End If
     End Sub
 
     Private Sub txtDeltaH_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDeltaH.KeyPress
-        If e.KeyChar = Chr(13) Or e.KeyChar = Chr(9) Then
+        If e.KeyChar = ControlChars.Cr Or e.KeyChar = ControlChars.Tab Then
             txtFcal.Focus()
         End If
         
@@ -977,7 +976,7 @@ Public Class Form1
 
     Private Sub txtCreate_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCreate.KeyPress
 
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = ControlChars.Cr Then
 
             Dim o As Object = New Object
             Dim ee As EventArgs = New System.EventArgs

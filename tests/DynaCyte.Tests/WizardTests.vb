@@ -100,7 +100,7 @@ Public Class WizardTests
         Assert.Equal({"You have to choose a name for the output file"}, Messages(AddressOf form.btnCreate.PerformClick))
         Assert.Equal({"The input and the output files must be different."}, Messages(Sub() Pick("shape.txt")))
         form.txtCreate.Text = "result"
-        Wizard.Press(form.txtCreate, Chr(13))
+        Wizard.Press(form.txtCreate, ControlChars.Cr)
         Assert.True(File.Exists(Path.Combine(folder, "result.txt")))
         Assert.Equal({"result.txt", "shape.txt", "three.txt"}, Listed())
         Assert.Equal({"The Output file alredy exists. Do you want to overwrite it?"}, Messages(Sub() Pick("three.txt"), DialogResult.Yes))
@@ -119,12 +119,12 @@ Public Class WizardTests
         Assert.Equal({"The value must be greater than -1."}, Messages(Sub() form.txtSigma.Text = "-1"))
         Assert.Equal({"The value must be smaller than 0.5."}, Messages(Sub() form.txtSigma.Text = "0.5"))
         Assert.Equal("", form.txtSigma.Text)
-        Wizard.Press(form.txtE, Chr(13))
+        Wizard.Press(form.txtE, ControlChars.Cr)
         Assert.True(form.txtSigma.Focused)
         form.txtFcal.Text = "2**3"
-        Assert.Equal({"Check the specified calibration factor."}, Messages(Sub() Wizard.Press(form.txtFcal, Chr(13))))
+        Assert.Equal({"Check the specified calibration factor."}, Messages(Sub() Wizard.Press(form.txtFcal, ControlChars.Cr)))
         form.txtFcal.Text = "2*3/4"
-        Wizard.Press(form.txtFcal, Chr(13))
+        Wizard.Press(form.txtFcal, ControlChars.Cr)
         Assert.Equal("1.5", form.txtFcal.Text)
     End Sub
 
