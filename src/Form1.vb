@@ -978,15 +978,12 @@ Public Class Form1
 
         If e.KeyChar = ControlChars.Cr Then
 
-            Dim o As Object = New Object
-            Dim ee As EventArgs = New System.EventArgs
             ' The extension is added here as well. btnCreate_Click then finds it already present
             ' and does not add it a second time.
             If Not (txtCreate.Text.EndsWith(".txt") Or txtCreate.Text.EndsWith(".TXT")) Then
                 txtCreate.Text = txtCreate.Text & ".txt"
             End If
-            ' btnCreate_Click uses neither argument, so placeholder values are passed.
-            btnCreate_Click(o, ee)
+            btnCreate_Click(sender, e)
 
 
         End If
